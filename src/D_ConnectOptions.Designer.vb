@@ -115,6 +115,7 @@ Option Explicit On
 		Me.a_ButtonConnect.RightToLeft = System.Windows.Forms.RightToLeft.No
 		Me.a_ButtonConnect.TabStop = True
 		Me.a_ButtonConnect.Name = "a_ButtonConnect"
+		Me.a_ButtonConnect.DialogResult = System.Windows.Forms.DialogResult.OK
 		Me.a_LabelBaudrate.Text = "Baudrate"
 		Me.a_LabelBaudrate.Size = New System.Drawing.Size(49, 17)
 		Me.a_LabelBaudrate.Location = New System.Drawing.Point(16, 48)

@@ -110,6 +110,7 @@ Option Explicit On
         Me.OKButton.RightToLeft = System.Windows.Forms.RightToLeft.No
         Me.OKButton.TabStop = True
         Me.OKButton.Name = "OKButton"
+        Me.OKButton.DialogResult = System.Windows.Forms.DialogResult.OK
         Me.a_L4quart.Text = "0x000000"
         Me.a_L4quart.Font = New System.Drawing.Font("Courier New", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.a_L4quart.Size = New System.Drawing.Size(73, 17)

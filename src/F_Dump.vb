@@ -6,7 +6,9 @@ Imports System.IO.Ports
 Friend Class F_Dump
 	Inherits System.Windows.Forms.Form
 
-	Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+	Private Sub Sleep(ByVal dwMilliseconds As Integer)
+		System.Threading.Thread.Sleep(dwMilliseconds)
+	End Sub
 
    Private Const DUMPSIZE As Short = 256
 

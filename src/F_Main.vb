@@ -2,7 +2,9 @@ Option Strict Off
 Option Explicit On
 Friend Class F_Main
 	Inherits System.Windows.Forms.Form
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        System.Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
 	Private Const AUTOCONNECTCOUNTER As Short = 2
 	''' <summary>

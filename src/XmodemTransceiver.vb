@@ -51,7 +51,9 @@ Friend Class XmodemTransceiver
     Private Const COMM_READ_TIMEOUT As Short = 1000 'ms
 
     'Initialisierung zum Senden
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        System.Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
 
     'Initialisierung Kommunikationsstack XModem
