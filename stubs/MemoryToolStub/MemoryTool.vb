@@ -86,10 +86,13 @@ Module MemoryTool
 
     Private Sub WatchOpens(ByVal p_iWatch As Integer)
         Dim l_abEvents(1023) As Byte
-        Do While libc_read(p_iWatch, l_abEvents, New IntPtr(l_abEvents.Length)).ToInt64() > 0
-            Interlocked.Increment(g_iResets)
-            ' Frees a reply that blocks because the program closed the port without reading it.
-            tcflush(g_iPortFd, TCIFLUSH)
+        Do
+            ' A read that a signal interrupts gives no event.
+            If libc_read(p_iWatch, l_abEvents, New IntPtr(l_abEvents.Length)).ToInt64() > 0 Then
+                Interlocked.Increment(g_iResets)
+                ' Frees a reply that blocks because the program closed the port without reading it.
+                tcflush(g_iPortFd, TCIFLUSH)
+            End If
         Loop
     End Sub
 
