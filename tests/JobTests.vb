@@ -78,33 +78,32 @@ Public Class JobTests
         Assert.Equal(l_abData.Concat(Enumerable.Repeat(CByte(&H1A), 84)), ModuleBytes(0, 384))
     End Sub
 
-    <Fact>
-    Public Sub LoadDatalogSavesItsArea()
-        Dim l_osFile As String = TempFile("DataLog.txt")
-        PutModuleBytes(&H7FFF, Text.Encoding.ASCII.GetBytes("<datalog>"))
-        PutModuleBytes(&H2FFFF, Text.Encoding.ASCII.GetBytes("<setup>"))
-        Dim l_oClick As IAsyncResult = Click(Main().mnuLoadDatalog)
+    ' Saves p_iCount bytes from p_iAddress through the menu item; the markers straddle the area's start
+    ' and end its last bytes.
+    Private Sub SavesArea(ByVal p_oItem As ToolStripMenuItem, ByVal p_iAddress As Integer, ByVal p_iCount As Integer)
+        Dim l_osFile As String = TempFile(p_oItem.Name & ".txt")
+        PutModuleBytes(p_iAddress - 1, Text.Encoding.ASCII.GetBytes("<area"))
+        PutModuleBytes(p_iAddress + p_iCount - 5, Text.Encoding.ASCII.GetBytes("area>"))
+        Dim l_oClick As IAsyncResult = Click(p_oItem)
         Answer(Dialog(), "Save", l_osFile)
         Finish(l_oClick)
-        Assert.Equal(ModuleBytes(&H8000, &H28000), File.ReadAllBytes(l_osFile))
+        Assert.Equal(ModuleBytes(p_iAddress, p_iCount), File.ReadAllBytes(l_osFile))
+    End Sub
+
+    <Fact>
+    Public Sub LoadDatalogSavesItsArea()
+        SavesArea(Main().mnuLoadDatalog, &H8000, &H28000)
     End Sub
 
     <Fact>
     Public Sub LoadSetupSavesItsArea()
-        Dim l_osFile As String = TempFile("Setup.txt")
-        PutModuleBytes(&H2FFFF, Text.Encoding.ASCII.GetBytes("<setup>"))
-        Dim l_oClick As IAsyncResult = Click(Main().mnuLoadSetup)
-        Answer(Dialog(), "Save", l_osFile)
-        Finish(l_oClick)
-        Assert.Equal(ModuleBytes(&H30000, &H10000), File.ReadAllBytes(l_osFile))
+        SavesArea(Main().mnuLoadSetup, &H30000, &H10000)
     End Sub
 
     <Fact>
     Public Sub InfoShowsTheModulesVersion()
         Dim l_oClick As IAsyncResult = Click(Main().mnuInfo)
-        Dim l_oMessage As Form = Dialog()
-        Assert.Equal("MemoryTool stand-in, version 1.0", MessageOf(l_oMessage).Trim())
-        Answer(l_oMessage, "OK")
+        Assert.Equal("MemoryTool stand-in, version 1.0", Message().Trim())
         Finish(l_oClick)
     End Sub
 
@@ -134,9 +133,7 @@ Public Class JobTests
         Dim l_oMain As F_Main = Main()
         Dim l_oClick As IAsyncResult = Click(l_oMain.mnuTest)
         Answer(Dialog(), "OK")
-        Dim l_oResult As Form = Dialog()
-        Assert.Equal("MemoryTool is OK!", MessageOf(l_oResult))
-        Answer(l_oResult, "OK")
+        Assert.Equal("MemoryTool is OK!", Message())
         Finish(l_oClick)
         Assert.Equal("test chip3", Text.Encoding.ASCII.GetString(ModuleBytes(&H30000, 10)))
     End Sub

@@ -64,9 +64,12 @@ Friend Module ProgramDriver
         Return l_oDialog
     End Function
 
-    ' The text of a message box.
-    Friend Function MessageOf(ByVal p_oDialog As Form) As String
-        Return CStr(p_oDialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(p_oDialog))
+    ' The text of the next message box, which is then answered with OK.
+    Friend Function Message() As String
+        Dim l_oDialog As Form = Dialog()
+        Dim l_osText As String = CStr(l_oDialog.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(l_oDialog))
+        Answer(l_oDialog, "OK")
+        Return l_osText
     End Function
 
     ' Presses the dialog's button p_osButton, in a file dialog after typing p_osFileName.

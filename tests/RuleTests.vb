@@ -20,9 +20,7 @@ Public Class RuleTests
             ' A command then reports the error and searches for the module again.
             Dim l_oClick As IAsyncResult = Click(l_oMain.a_ButtonErase)
             Answer(Dialog(), "OK")
-            Dim l_oMessage As Form = Dialog()
-            Assert.Equal("Communication error! try to reconnect.", MessageOf(l_oMessage))
-            Answer(l_oMessage, "OK")
+            Assert.Equal("Communication error! try to reconnect.", Message())
             Finish(l_oClick)
         End Using
         Assert.Equal(MODULEPORT, l_oMain.a_StatusBar.Items(0).Text)
@@ -48,9 +46,7 @@ Public Class RuleTests
             Finish(l_oClick)
             l_oClick = Click(l_oMain.a_ButtonSend)
             Answer(Dialog(), "Open", l_osLarge)
-            Dim l_oMessage As Form = Dialog()
-            Assert.Equal("File to large for MemoryTool!", MessageOf(l_oMessage))
-            Answer(l_oMessage, "OK")
+            Assert.Equal("File to large for MemoryTool!", Message())
             Finish(l_oClick)
             Assert.Equal(0, l_oModule.BytesToRead)
         End Using
