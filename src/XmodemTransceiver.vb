@@ -167,8 +167,8 @@ Friend Class XmodemTransceiver
     End Function
 
     Private Sub writePacket()
-        ' After 255, the next packet goes out as number 1.
-        If a_sPacketNumber <= 0 Or a_sPacketNumber > 255 Then a_sPacketNumber = 1
+        ' Packet numbers go on modulo 256: after 255, the next packet goes out as number 0.
+        If a_sPacketNumber > 255 Then a_sPacketNumber = 0
         'Paketumgebung aufbereiten
         a_oSerialPort.Write(New Byte() {&H1}, 0, 1)
         a_oSerialPort.Write(New Byte() {CByte(a_sPacketNumber And &HFF)}, 0, 1)

@@ -68,14 +68,14 @@ Public Class JobTests
     <Fact>
     Public Sub FileToMemoryLoadsItAtZero()
         Dim l_osFile As String = TempFile("ToModule.dat")
-        Dim l_abData(299) As Byte
+        Dim l_abData(32999) As Byte
         Call New Random(7).NextBytes(l_abData)
         File.WriteAllBytes(l_osFile, l_abData)
         Dim l_oClick As IAsyncResult = Click(Main().a_ButtonSend)
         Answer(Dialog(), "Open", l_osFile)
         Finish(l_oClick)
-        ' Three packets: the last one is padded with &H1A.
-        Assert.Equal(l_abData.Concat(Enumerable.Repeat(CByte(&H1A), 84)), ModuleBytes(0, 384))
+        ' 258 packets, numbered on past 255 as 0, 1 and 2; the last one is padded with &H1A.
+        Assert.Equal(l_abData.Concat(Enumerable.Repeat(CByte(&H1A), 24)), ModuleBytes(0, 33024))
     End Sub
 
     ' Saves p_iCount bytes from p_iAddress through the menu item; the markers straddle the area's start
