@@ -12,10 +12,10 @@ Friend Class D_ConnectOptions
 		End
 	End Sub
 
-	Private Sub D_ConnectOptions_Activated(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Activated
+	Private Sub D_ConnectOptions_Shown(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Me.Shown
 
-		' Activated fires each time the dialog regains focus, so any chosen port and speed are
-		' reset to the first port and 38400.
+		' The lists are built when the dialog is shown, not each time it regains focus, so a chosen
+		' port and speed stay while the user visits another window.
 		InitComPorts()
 
 	End Sub
@@ -60,20 +60,20 @@ Friend Class D_ConnectOptions
 		On Error Resume Next
 
 		Dim s As String
-		Dim Port As Short
+		Dim Port As SerialPort
 
-		' Build the full buffer
-		s = "COM" & CStr(nPort) & ":9600,n,8,1"
+		' Build the port name; the port is opened with 9600,n,8,1
+		s = "COM" & CStr(nPort)
 
-		Port = FreeFile()
+		Port = New SerialPort(s, 9600, Parity.None, 8, StopBits.One)
 		Err.Clear()
-		FileOpen(Port, s, OpenMode.Input)
+		Port.Open()
 
 		' Under On Error Resume Next a failed open sets Err instead of throwing, which yields
 		' False.
 		COMPort_Exists = (Err.Number = 0)
 
-		FileClose(Port)
+		Port.Close()
 
 		On Error GoTo 0
 	End Function

@@ -28,6 +28,21 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Public Sub ConnectOptionsKeepTheChoiceWhenTheyRegainFocus()
+        Dim l_oShow As IAsyncResult = Main().BeginInvoke(New Func(Of DialogResult)(Function() My.Forms.D_ConnectOptions.ShowDialog()))
+        Dim l_oOptions As D_ConnectOptions = Dialog()
+        ' The user picks 9600, visits another window and comes back to the dialog.
+        OnUi(Function()
+                 l_oOptions.a_ComboSpeed.SelectedIndex = 0
+                 GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(l_oOptions, {EventArgs.Empty})
+                 Return True
+             End Function)
+        Assert.Equal("9600", l_oOptions.a_ComboSpeed.Text)
+        Answer(l_oOptions, "connect")
+        Finish(l_oShow)
+    End Sub
+
+    <Fact>
     Public Sub BannerGivesNameAndSizeThatFileToMemoryKeeps()
         Dim l_oMain As F_Main = Main()
         Dim l_osEmpty As String = TempFile("empty.dat")
