@@ -45,6 +45,7 @@ Friend Class XmodemTransceiver
         TIMEOUT = -2
         INVALIDNUMBER = -3
         INVALIDCS = -4
+        REPEATED = -5
     End Enum
 
     Private Const XMODEM_RECEIVE_TIMEOUT As Short = 30
@@ -209,6 +210,8 @@ Friend Class XmodemTransceiver
         Dim btControl As Byte
         Dim sCrcTimeout As Short
         Dim sTimeOutCounter As Short
+        Dim sWaits As Short
+        Dim sPacketStatus As Short
 
         sCrcTimeout = 0
         Do
@@ -237,10 +240,15 @@ Friend Class XmodemTransceiver
             While a_oSerialPort.BytesToRead = 0
                 Sleep(10)
                 sTimeOutCounter = sTimeOutCounter + 1
-                ' 30 passes of Sleep(10) take at least about 300 ms. Setting CAN ends the Do loop,
-                ' and the function then returns ABORT, not TIMEOUT.
+                ' 30 passes of Sleep(10) take at least about 300 ms. Then the next pass of the Do
+                ' loop waits again, in the start state after sending the start signal again. After
+                ' 2 * CRC_TO_CS_CHANGE such waits the sender gets a cancel and ABORT is returned.
                 If sTimeOutCounter > XMODEM_RECEIVE_TIMEOUT Then
-                    btControl = XmodemControls.CAN
+                    sWaits = sWaits + 1
+                    If sWaits > 2 * CRC_TO_CS_CHANGE Then
+                        cancelCommunication()
+                        Return XmodemErrors.ABORT
+                    End If
                     Exit While
                 End If
             End While
@@ -255,10 +263,13 @@ Friend Class XmodemTransceiver
                 If btControl = &H1 Then
                     ' A bad packet is answered with NACK, and reading continues so the sender can
                     ' repeat it.
-                    If readPacket() = XmodemErrors.OK Then
+                    sPacketStatus = readPacket()
+                    If sPacketStatus = XmodemErrors.OK Then
                         'Quittieren und Empfangen bestätigen
                         a_oSerialPort.Write(New Byte() {XmodemControls.ACK}, 0, 1)
                         Return XmodemErrors.OK
+                    ElseIf sPacketStatus = XmodemErrors.REPEATED Then
+                        a_oSerialPort.Write(New Byte() {XmodemControls.ACK}, 0, 1)
                     Else
                         a_oSerialPort.Write(New Byte() {XmodemControls.NACK}, 0, 1)
                     End If
@@ -318,8 +329,10 @@ ErrorAbort:
                 Return XmodemErrors.INVALIDCS
             End If
         End If
-        ' The number is only checked against its complement, not against the previous packet. It
-        ' also ends the -1 start state, so the start signal is not sent again.
+        ' A packet with the previous packet's number again was sent once more because its ACK got
+        ' lost: it is acknowledged, but its data are not handed on a second time.
+        If btPacketNumber = a_sPacketNumber Then Return XmodemErrors.REPEATED
+        ' The number also ends the -1 start state, so the start signal is not sent again.
         a_sPacketNumber = btPacketNumber
         readPacket = XmodemErrors.OK
     End Function

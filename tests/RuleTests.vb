@@ -76,7 +76,7 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Public Sub ReceiveNaksBadPacketsAndTakesTheGoodOne()
+    Public Sub ReceiveNaksBadPacketsAndTakesEachGoodOneOnce()
         Dim l_oXmodem As New XmodemTransceiver()
         Dim l_abBad() As Byte = Enumerable.Repeat(CByte(&H55), 128).ToArray()
         Dim l_abGood() As Byte = Enumerable.Range(0, 128).Select(Function(i) CByte(i + 32)).ToArray()
@@ -94,6 +94,15 @@ Public Class RuleTests
             ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.ACK)
             Assert.Equal(XmodemTransceiver.XmodemErrors.OK, l_oReceive.Result)
             Assert.Equal(l_abGood, l_oXmodem.getData().Take(128))
+
+            ' The same packet again, as after a lost ACK, is acknowledged and skipped.
+            l_oReceive = Task.Run(Function() l_oXmodem.receivePacket())
+            l_oSender.Write(Packet(1, 254, l_abGood, l_oXmodem.CalculateCRC(l_abGood, 128)), 0, 133)
+            ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.ACK)
+            l_oSender.Write(Packet(2, 253, l_abBad, l_oXmodem.CalculateCRC(l_abBad, 128)), 0, 133)
+            ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.ACK)
+            Assert.Equal(XmodemTransceiver.XmodemErrors.OK, l_oReceive.Result)
+            Assert.Equal(l_abBad, l_oXmodem.getData().Take(128))
         End Using
     End Sub
 
@@ -110,8 +119,12 @@ Public Class RuleTests
             ' The receiver cancels in turn.
             ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.CAN)
 
+            ' On silence the start signal goes out again, then as NACK for checksums, and at the end
+            ' the sender gets a cancel.
             l_oXmodem.initReceive()
             Assert.Equal(XmodemTransceiver.XmodemErrors.ABORT, l_oXmodem.receivePacket())
+            ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.NACK)
+            ReadUntil(l_oSender, XmodemTransceiver.XmodemControls.CAN)
         End Using
     End Sub
 
