@@ -279,11 +279,13 @@ exitFunction:
 
         'open file
         On Error GoTo FileError
-        l_Ffile = New System.IO.FileStream(a_DialogSave.FileName, IO.FileMode.Create)
+        ' Opened without truncating, so a file that exists keeps its contents until the device
+        ' has answered.
+        l_Ffile = New System.IO.FileStream(a_DialogSave.FileName, IO.FileMode.OpenOrCreate)
         l_Bfile = New System.IO.BinaryWriter(l_Ffile)
-        ' From here errors are no longer caught, so a failing serial call raises out of the
-        ' handler.
-        On Error GoTo 0
+        ' From here a failing serial call goes to TransferError, which closes the file and gives
+        ' the controls back.
+        On Error GoTo TransferError
 
         'check if device answers
         If checkShell() = False Then
@@ -292,6 +294,7 @@ exitFunction:
             autoConnect()
             Exit Sub
         End If
+        l_Ffile.SetLength(0)
 
         disableComponents()
         a_ProgBar.Value = 0
@@ -348,6 +351,15 @@ FileError:
         MsgBox("unable to open file!")
         Exit Sub
 
+TransferError:
+        l_Bfile.Close()
+        a_ProgBar.Value = 0
+        a_StatusBar.Items(2).Text = g_osDevice
+        enableComponents()
+        MsgBox("file receive aborted!")
+        autoConnect()
+        Exit Sub
+
 InterfaceError:
     End Sub
 
@@ -387,7 +399,9 @@ InterfaceError:
         End If
         l_Ffile = New System.IO.FileStream(a_DialogOpen.FileName, IO.FileMode.Open)
         l_dFileStream = New System.IO.BinaryReader(l_Ffile)
-        On Error GoTo 0
+        ' A failing serial call goes to TransferError, which closes the file and gives the controls
+        ' back.
+        On Error GoTo TransferError
 
         'check if device answers
         If checkShell() = False Then
@@ -453,6 +467,14 @@ InterfaceError:
 
 FileError:
         MsgBox("unable to open file!")
+        Exit Sub
+
+TransferError:
+        l_dFileStream.Close()
+        MsgBox("file send aborted!")
+        a_ProgBar.Value = 0
+        a_StatusBar.Items(2).Text = g_osDevice
+        enableComponents()
         Exit Sub
 
 InterfaceError:
