@@ -55,7 +55,7 @@ Friend Class F_Dump
 	'****************************************************************************************************
 	Public Sub actualDump()
 		Dim l_line As String
-		Dim l_actETXState As String
+		Dim l_dumpLine As String
 
 		If Not F_Main.checkShell() Then
 			MsgBox("Communicationerror with memorydevice! try to reconnect")
@@ -78,12 +78,12 @@ Friend Class F_Dump
                 If InStr(l_line, vbCr) <> 0 Then
 
                     ' display output of dump
-                    l_actETXState = Mid(l_line, 1, InStr(l_line, vbCr) - 2) 'delete ETX and CMD
+                    l_dumpLine = Mid(l_line, 1, InStr(l_line, vbCr) - 2) 'delete ETX and CMD
                     l_line = Mid(l_line, InStr(l_line, vbCr) + 1, Len(l_line)) 'delete echoline
 
                     ' Lines not starting with "0" are dropped.
-                    If Mid(l_actETXState, 1, 1) = "0" Then
-                        a_ListDump.Items.Add(l_actETXState)
+                    If Mid(l_dumpLine, 1, 1) = "0" Then
+                        a_ListDump.Items.Add(l_dumpLine)
                     End If
 
                 End If

@@ -256,7 +256,7 @@ exitFunction:
         ' An upper bound of XMODEMPACKETSIZE gives 129 elements; only the first 128 are written.
         Dim l_bBuffer(XMODEMPACKETSIZE) As Byte
         Dim l_dCounter, l_dInnerCounter As Double
-        Dim l_dDeltaTime As Double
+        Dim l_dProgressStep As Double
         Dim l_dSerialInterface As XmodemTransceiver
         Dim l_iReceiveStatus As Short
         Dim l_Bfile As System.IO.BinaryWriter
@@ -301,7 +301,7 @@ exitFunction:
         l_dCounter = 0
         ' Progress per 128-byte packet; for the datalog, 163840 / 128 = 1280 packets, so each adds
         ' 0.078125.
-        l_dDeltaTime = 100 / (p_lDataSize / 128)
+        l_dProgressStep = 100 / (p_lDataSize / 128)
 
         a_StatusBar.Items(2).Text = "read data..."
         'start transmission
@@ -331,8 +331,8 @@ exitFunction:
                     l_Bfile.Write(l_bBuffer, 0, 128)
                 End If
 
-                If (l_dCounter + l_dDeltaTime) < a_ProgBar.Maximum Then
-                    l_dCounter = l_dCounter + l_dDeltaTime
+                If (l_dCounter + l_dProgressStep) < a_ProgBar.Maximum Then
+                    l_dCounter = l_dCounter + l_dProgressStep
                     a_ProgBar.Value = l_dCounter
                     Me.Refresh()
                 End If
@@ -366,12 +366,12 @@ InterfaceError:
     Private Sub a_ButtonSend_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles a_ButtonSend.Click
         Dim l_dCounter As Integer
         Dim l_dCounter2, l_dBytesToSend, l_dChunkSize, l_dChunkSent, l_dFileSize As Integer
-        Dim l_dFileStream As System.IO.BinaryReader
+        Dim l_Bfile As System.IO.BinaryReader
         Dim l_dSerialInterface As XmodemTransceiver
         Dim l_bBuffer() As Byte
         Dim l_bChunkBuffer(XMODEMPACKETSIZE) As Byte
         Dim l_Ffile As System.IO.FileStream
-        Dim l_dCounter3, l_dCounter4 As Double
+        Dim l_dProgress, l_dProgressStep As Double
 
         l_dSerialInterface = New XmodemTransceiver
         l_dSerialInterface.setSerialInterface(a_Comm)
@@ -398,14 +398,14 @@ InterfaceError:
             Exit Sub
         End If
         l_Ffile = New System.IO.FileStream(a_DialogOpen.FileName, IO.FileMode.Open)
-        l_dFileStream = New System.IO.BinaryReader(l_Ffile)
+        l_Bfile = New System.IO.BinaryReader(l_Ffile)
         ' A failing serial call goes to TransferError, which closes the file and gives the controls
         ' back.
         On Error GoTo TransferError
 
         'check if device answers
         If checkShell() = False Then
-            l_dFileStream.Close()
+            l_Bfile.Close()
             MsgBox("Communication error! Try to reconnect.")
             autoConnect()
             Exit Sub
@@ -413,10 +413,10 @@ InterfaceError:
 
         disableComponents()
 
-        l_dCounter3 = 0
+        l_dProgress = 0
         a_ProgBar.Value = 0
         ' One step per packet; 300 bytes gives 100 / (2 + 1) = 33.3 per packet.
-        l_dCounter4 = 100 / (l_dFileSize \ 128 + 1)
+        l_dProgressStep = 100 / (l_dFileSize \ 128 + 1)
 
         a_StatusBar.Items(2).Text = "send data..."
 
@@ -428,7 +428,7 @@ InterfaceError:
         Do Until l_dCounter >= l_dFileSize
             l_dChunkSize = l_dFileSize - l_dCounter
             If l_dChunkSize > XMODEMPACKETSIZE Then l_dChunkSize = XMODEMPACKETSIZE
-            l_bBuffer = l_dFileStream.ReadBytes(l_dChunkSize)
+            l_bBuffer = l_Bfile.ReadBytes(l_dChunkSize)
             l_bBuffer.CopyTo(l_bChunkBuffer, 0) 'copy data to packet
             If l_dChunkSize < XMODEMPACKETSIZE Then
                 For l_dCounter2 = l_dChunkSize To XMODEMPACKETSIZE - 1
@@ -441,7 +441,7 @@ InterfaceError:
             End If
             l_dSerialInterface.setData((l_bChunkBuffer))
             If l_dSerialInterface.sendPacket() = -1 Then
-                l_dFileStream.Close()
+                l_Bfile.Close()
                 MsgBox("file send aborted!")
                 a_ProgBar.Value = 0
                 a_StatusBar.Items(2).Text = g_osDevice
@@ -449,15 +449,15 @@ InterfaceError:
                 Exit Sub
             Else
                 l_dCounter = l_dCounter + l_dChunkSize
-                If (l_dCounter3 + l_dCounter4) < a_ProgBar.Maximum Then
-                    l_dCounter3 = l_dCounter3 + l_dCounter4
-                    a_ProgBar.Value = l_dCounter3
+                If (l_dProgress + l_dProgressStep) < a_ProgBar.Maximum Then
+                    l_dProgress = l_dProgress + l_dProgressStep
+                    a_ProgBar.Value = l_dProgress
                     Me.Refresh()
                 End If
                 Application.DoEvents()
             End If
         Loop
-        l_dFileStream.Close()
+        l_Bfile.Close()
 
         l_dSerialInterface.finishSend()
         a_ProgBar.Value = 0
@@ -470,7 +470,7 @@ FileError:
         Exit Sub
 
 TransferError:
-        l_dFileStream.Close()
+        l_Bfile.Close()
         MsgBox("file send aborted!")
         a_ProgBar.Value = 0
         a_StatusBar.Items(2).Text = g_osDevice
@@ -481,7 +481,7 @@ InterfaceError:
     End Sub
 
     Public Sub mnuInfo_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuInfo.Click
-        Dim l_osTmp As String
+        Dim l_osBuffer As String
 
         If checkShell() = False Then
             MsgBox("Communication error! Try to reconnect.")
@@ -489,17 +489,17 @@ InterfaceError:
             Exit Sub
         End If
 
-        l_osTmp = ""
+        l_osBuffer = ""
         a_Comm.Write("version" & vbCr)
         Do
             If a_Comm.BytesToRead > 0 Then
-                l_osTmp = l_osTmp & Chr(a_Comm.ReadByte())
+                l_osBuffer = l_osBuffer & Chr(a_Comm.ReadByte())
             End If
-        Loop Until InStr(l_osTmp, PROMPTSYMBOL)
+        Loop Until InStr(l_osBuffer, PROMPTSYMBOL)
         ' Keeps the text from two characters after the first CR up to the last CR, which drops the
         ' reply's first line and the closing line holding the prompt.
-        l_osTmp = Mid(l_osTmp, InStr(l_osTmp, vbCr) + 2, InStrRev(l_osTmp, vbCr) - InStr(l_osTmp, vbCr) - 2)
-        MsgBox(l_osTmp)
+        l_osBuffer = Mid(l_osBuffer, InStr(l_osBuffer, vbCr) + 2, InStrRev(l_osBuffer, vbCr) - InStr(l_osBuffer, vbCr) - 2)
+        MsgBox(l_osBuffer)
     End Sub
 
 
@@ -538,7 +538,7 @@ InterfaceError:
         F_Dump.ShowDialog()
     End Sub
 
-    Private Sub TestToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTest.Click
+    Private Sub mnuTest_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuTest.Click
         Dim test As Boolean
         Dim errors As Integer
         Dim i As Integer
@@ -579,16 +579,16 @@ InterfaceError:
     End Sub
 
     Private Function ReadTest(ByVal p_iChipNumber As Integer) As Boolean
-        Dim write_address As Integer
+        Dim read_address As Integer
         Dim returnBuffer As String
         Dim result As Boolean
 
 
-        write_address = CInt(p_iChipNumber) * &H10000
+        read_address = CInt(p_iChipNumber) * &H10000
         ' Leftover replies from the writes are discarded so only the answer to this read is
         ' searched; the 100 ms wait is the only pacing.
         a_Comm.DiscardInBuffer()
-        a_Comm.Write("read " & write_address & " 10" + vbCr)
+        a_Comm.Write("read " & read_address & " 10" + vbCr)
         Sleep(100)
         returnBuffer = a_Comm.ReadExisting
 

@@ -292,7 +292,7 @@ ErrorAbort:
     Public Function readPacket() As Short
         Const PACKETSIZE As Short = 128
 
-        Dim sPacketNumber As Short
+        Dim sCounter As Short
         Dim btPacketNumber As Byte
         Dim abtCheckAddition() As Byte
 
@@ -308,8 +308,8 @@ ErrorAbort:
         End If
 
         'Datenpaket in den Puffer einlesen
-        For sPacketNumber = 1 To PACKETSIZE
-            a_abtPacketBuffer(sPacketNumber - 1) = readByteFromSerialInterface()
+        For sCounter = 1 To PACKETSIZE
+            a_abtPacketBuffer(sCounter - 1) = readByteFromSerialInterface()
         Next
 
         'Checksumme überprüfen
