@@ -31,8 +31,8 @@ Friend Class D_ConnectOptions
 		a_ButtonConnect.Enabled = False
 
 		a_ComboSpeed.Items.Clear()
-		a_ComboSpeed.Items.Add(CStr(9600))
-		a_ComboSpeed.Items.Add(CStr(38400))
+		a_ComboSpeed.Items.Add("9600")
+		a_ComboSpeed.Items.Add("38400")
 
 		' Index 1 is 38400.
 		a_ComboSpeed.SelectedIndex = 1

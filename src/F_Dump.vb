@@ -108,7 +108,7 @@ Friend Class F_Dump
 	Public Function BaseConvert(ByRef NumIn As String, ByRef BaseIn As Byte, ByRef BaseOut As Byte) As String
 		Dim cValue As Short
 		Dim NumOut As String
-        Dim DValue, D1 As Double
+        Dim DValue As Double
 		Dim DRest As Double
 		Dim NumUp As String
 		Dim lp_Len, lp_Idx As Short
@@ -147,8 +147,7 @@ Friend Class F_Dump
 		Next lp_Idx
 
 		Do 'Change the Number into another Base
-			D1 = BaseOut
-			DRest = DValue - Int(DValue / D1) * D1
+			DRest = DValue - Int(DValue / BaseOut) * BaseOut
 			DValue = (DValue - DRest) / BaseOut
 
 			If (DRest >= 10) Then ' Convert Numbers to Text

@@ -94,7 +94,7 @@ Friend Class F_Main
             For l_dCounterJ = 0 To (D_ConnectOptions.a_ComboCOM.Items.Count - 1)
                 D_ConnectOptions.a_ComboCOM.SelectedIndex = l_dCounterJ
                 a_ProgBar.Value = l_dCounterJ
-                If beginComm((D_ConnectOptions.a_ComboCOM.Text), (D_ConnectOptions.a_ComboSpeed.Text)) Then
+                If beginComm(D_ConnectOptions.a_ComboCOM.Text, D_ConnectOptions.a_ComboSpeed.Text) Then
                     GoTo exitLoops
                 End If
             Next l_dCounterJ
@@ -252,10 +252,9 @@ exitFunction:
     End Sub
 
     Private Sub loadData(ByRef p_osDefaultFileName As String, ByRef p_osFileExtension As String, ByVal p_lStartAddress As Integer, ByVal p_lDataSize As Integer)
-        Dim l_osBuffer As String
         ' An upper bound of XMODEMPACKETSIZE gives 129 elements; only the first 128 are written.
         Dim l_bBuffer(XMODEMPACKETSIZE) As Byte
-        Dim l_dCounter, l_dInnerCounter As Double
+        Dim l_dCounter As Double
         Dim l_dProgressStep As Double
         Dim l_dSerialInterface As XmodemTransceiver
         Dim l_iReceiveStatus As Short
@@ -365,7 +364,7 @@ InterfaceError:
 
     Private Sub a_ButtonSend_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles a_ButtonSend.Click
         Dim l_dCounter As Integer
-        Dim l_dCounter2, l_dBytesToSend, l_dChunkSize, l_dChunkSent, l_dFileSize As Integer
+        Dim l_dCounter2, l_dChunkSize, l_dFileSize As Integer
         Dim l_Bfile As System.IO.BinaryReader
         Dim l_dSerialInterface As XmodemTransceiver
         Dim l_bBuffer() As Byte
@@ -439,7 +438,7 @@ InterfaceError:
                     l_bChunkBuffer(l_dCounter2) = 26 ' fill packet to end
                 Next l_dCounter2
             End If
-            l_dSerialInterface.setData((l_bChunkBuffer))
+            l_dSerialInterface.setData(l_bChunkBuffer)
             If l_dSerialInterface.sendPacket() = -1 Then
                 l_Bfile.Close()
                 MsgBox("file send aborted!")
@@ -533,7 +532,7 @@ InterfaceError:
 
     Public Sub mnuDump_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles mnuDump.Click
         ' The scroll range follows the memory size read from the banner.
-        F_Dump.initScrollBar((g_lMemorySize))
+        F_Dump.initScrollBar(g_lMemorySize)
         F_Dump.actualDump()
         F_Dump.ShowDialog()
     End Sub
@@ -571,7 +570,7 @@ InterfaceError:
 
         ' Chips are 0x10000 bytes apart: addresses 0, 65536, 131072 and 196608. The length 10
         ' matches "test chipN", sent next without a CR.
-        write_address = CInt(p_iChipNumber) * &H10000
+        write_address = p_iChipNumber * &H10000
         a_Comm.Write("write " & write_address & " 10" + vbCr)
         Sleep(50)
         a_Comm.Write("test chip" & p_iChipNumber)
@@ -584,7 +583,7 @@ InterfaceError:
         Dim result As Boolean
 
 
-        read_address = CInt(p_iChipNumber) * &H10000
+        read_address = p_iChipNumber * &H10000
         ' Leftover replies from the writes are discarded so only the answer to this read is
         ' searched; the 100 ms wait is the only pacing.
         a_Comm.DiscardInBuffer()
