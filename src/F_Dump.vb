@@ -65,7 +65,7 @@ Friend Class F_Dump
 			a_ListDump.Items.Clear() 'clear Memoryview
 
 			'send dump command
-			F_Main.a_Comm.Write("dump " & CStr(a_Scroll.Value * DUMPSIZE) & " " & CStr(DUMPSIZE) & Chr(13))
+			F_Main.a_Comm.Write("dump " & CStr(a_Scroll.Value * DUMPSIZE) & " " & CStr(DUMPSIZE) & vbCr)
 			l_line = "" 'delete serial buffer
 
             'wait 200ms for echo of transmitting Chars

@@ -159,8 +159,8 @@ exitLoops:
                 ' Takes the text from the fourth character up to and including ")"; line breaks
                 ' inside it become spaces so it fits the single status panel.
                 g_osDevice = Mid(l_osBuffer, 4, InStr(l_osBuffer, ")") - 3)
-                g_osDevice = g_osDevice.Replace(Convert.ToChar(10), Convert.ToChar(32))
-                g_osDevice = g_osDevice.Replace(Convert.ToChar(13), Convert.ToChar(32))
+                g_osDevice = g_osDevice.Replace(vbLf, " ")
+                g_osDevice = g_osDevice.Replace(vbCr, " ")
                 ' The size sits between "(" and ")" with the last two characters before ")" left
                 ' out, and counts units of UNITFACTOR bytes. With "(" at position 10 and ")" at
                 ' 16, Mid takes three characters from position 11; "256" gives 262144 bytes.
@@ -300,19 +300,19 @@ exitFunction:
         l_dCounter = 0
         ' Progress per 128-byte packet; for the datalog, 163840 / 128 = 1280 packets, so each adds
         ' 0.078125.
-        l_dProgressStep = 100 / (p_lDataSize / 128)
+        l_dProgressStep = 100 / (p_lDataSize / XMODEMPACKETSIZE)
 
         a_StatusBar.Items(2).Text = "read data..."
         'start transmission
         a_Comm.Write("send " & p_lStartAddress & " " & p_lDataSize & vbCr)
 
         l_dSerialInterface.initReceive()
-        l_iReceiveStatus = 1
-        Do While l_iReceiveStatus <> 0
+        l_iReceiveStatus = XmodemTransceiver.XmodemErrors.OK
+        Do While l_iReceiveStatus <> XmodemTransceiver.XmodemErrors.EOT
             l_iReceiveStatus = l_dSerialInterface.receivePacket()
             ' autoConnect disables the controls again right after they are enabled here, then
             ' searches for the module anew.
-            If l_iReceiveStatus = -1 Then
+            If l_iReceiveStatus = XmodemTransceiver.XmodemErrors.ABORT Then
                 l_dSerialInterface.finishReceive()
                 l_Bfile.Close()
                 a_ProgBar.Value = 0
@@ -324,10 +324,10 @@ exitFunction:
             Else
                 l_bBuffer = l_dSerialInterface.getData
 
-                ' Status -1 aborts, 0 ends the loop and its buffer is not written; every other
+                ' ABORT aborts, EOT ends the loop and its buffer is not written; every other
                 ' status adds exactly 128 bytes, so the file is always a multiple of 128 bytes.
-                If l_iReceiveStatus <> 0 Then
-                    l_Bfile.Write(l_bBuffer, 0, 128)
+                If l_iReceiveStatus <> XmodemTransceiver.XmodemErrors.EOT Then
+                    l_Bfile.Write(l_bBuffer, 0, XMODEMPACKETSIZE)
                 End If
 
                 If (l_dCounter + l_dProgressStep) < a_ProgBar.Maximum Then
@@ -415,7 +415,7 @@ InterfaceError:
         l_dProgress = 0
         a_ProgBar.Value = 0
         ' One step per packet; 300 bytes gives 100 / (2 + 1) = 33.3 per packet.
-        l_dProgressStep = 100 / (l_dFileSize \ 128 + 1)
+        l_dProgressStep = 100 / (l_dFileSize \ XMODEMPACKETSIZE + 1)
 
         a_StatusBar.Items(2).Text = "send data..."
 
@@ -431,15 +431,15 @@ InterfaceError:
             l_bBuffer.CopyTo(l_bChunkBuffer, 0) 'copy data to packet
             If l_dChunkSize < XMODEMPACKETSIZE Then
                 For l_dCounter2 = l_dChunkSize To XMODEMPACKETSIZE - 1
-                    ' 26 is the Ctrl-Z fill byte of XMODEM. Padding also keeps bytes of the
+                    ' EOF (26, Ctrl-Z) is the fill byte of XMODEM. Padding also keeps bytes of the
                     ' previous packet, still in the reused buffer, from being sent again. A
                     ' 300-byte file goes as 128, 128 and 44 bytes, the last padded from index 44
                     ' to 127.
-                    l_bChunkBuffer(l_dCounter2) = 26 ' fill packet to end
+                    l_bChunkBuffer(l_dCounter2) = XmodemTransceiver.XmodemControls.EOF ' fill packet to end
                 Next l_dCounter2
             End If
             l_dSerialInterface.setData(l_bChunkBuffer)
-            If l_dSerialInterface.sendPacket() = -1 Then
+            If l_dSerialInterface.sendPacket() = XmodemTransceiver.XmodemErrors.ABORT Then
                 l_Bfile.Close()
                 MsgBox("file send aborted!")
                 a_ProgBar.Value = 0

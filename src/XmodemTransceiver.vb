@@ -16,7 +16,7 @@ Friend Class XmodemTransceiver
     ''' Upper bound 128 gives 129 elements (0 to 128). Only the first 128 are sent or filled. An
     ''' array passed to setData must hold at least 128 bytes.
     ''' </summary>
-    Private a_abtPacketBuffer(128) As Byte
+    Private a_abtPacketBuffer(XMODEMPACKETSIZE) As Byte
 
     'Konstanten zur Steuerung des Kommunikationsprogrammes
     Private Const XMODEMPACKETSIZE As Short = 128
@@ -171,7 +171,7 @@ Friend Class XmodemTransceiver
         ' Packet numbers go on modulo 256: after 255, the next packet goes out as number 0.
         If a_sPacketNumber > 255 Then a_sPacketNumber = 0
         'Paketumgebung aufbereiten
-        a_oSerialPort.Write(New Byte() {&H1}, 0, 1)
+        a_oSerialPort.Write(New Byte() {XmodemControls.SOH}, 0, 1)
         a_oSerialPort.Write(New Byte() {CByte(a_sPacketNumber And &HFF)}, 0, 1)
         a_oSerialPort.Write(New Byte() {CByte((a_sPacketNumber Xor &HFF) And &HFF)}, 0, 1)
 
@@ -260,7 +260,7 @@ Friend Class XmodemTransceiver
                 ' readByteFromSerialInterface, are turned into ABORT.
                 On Error GoTo ErrorAbort
                 'SOH Modus, Paket fertig im Puffer einlesen
-                If btControl = &H1 Then
+                If btControl = XmodemControls.SOH Then
                     ' A bad packet is answered with NACK, and reading continues so the sender can
                     ' repeat it.
                     sPacketStatus = readPacket()
@@ -290,8 +290,6 @@ ErrorAbort:
     End Function
 
     Public Function readPacket() As Short
-        Const PACKETSIZE As Short = 128
-
         Dim sCounter As Short
         Dim btPacketNumber As Byte
         Dim abtCheckAddition() As Byte
@@ -308,18 +306,18 @@ ErrorAbort:
         End If
 
         'Datenpaket in den Puffer einlesen
-        For sCounter = 1 To PACKETSIZE
+        For sCounter = 1 To XMODEMPACKETSIZE
             a_abtPacketBuffer(sCounter - 1) = readByteFromSerialInterface()
         Next
 
         'Checksumme überprüfen
         If Not a_bDataMode Then
-            If readByteFromSerialInterface() <> CalculateCS(a_abtPacketBuffer, PACKETSIZE)(0) Then
+            If readByteFromSerialInterface() <> CalculateCS(a_abtPacketBuffer, XMODEMPACKETSIZE)(0) Then
                 Return XmodemErrors.INVALIDCS
             End If
         ElseIf a_bDataMode Then
             'Auslesen, ausrechnen und vergleichen des ersten Bytes
-            abtCheckAddition = CalculateCRC(a_abtPacketBuffer, PACKETSIZE)
+            abtCheckAddition = CalculateCRC(a_abtPacketBuffer, XMODEMPACKETSIZE)
             If readByteFromSerialInterface() <> abtCheckAddition(0) Then
                 Return XmodemErrors.INVALIDCS
             End If
