@@ -1,4 +1,4 @@
-' One test a job of shared/jobs.md, through F_Main as the program runs it, on the MemoryTool stand-in.
+' One test for each of the program's jobs, through F_Main as the program runs it, on the MemoryTool stand-in.
 Public Class JobTests
     <Fact>
     Public Sub StartFindsTheModule()
